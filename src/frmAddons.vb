@@ -151,6 +151,7 @@ Public Class frmAddons
             .Padding = New Padding(20)
         }
         pnlMain.Controls.Add(pnlContent)
+        pnlContent.BringToFront() ' El relleno se acopla al final, debajo del encabezado
 
         ' Addons panel
         pnlAddons = New Panel With {
