@@ -152,7 +152,8 @@ Public Class frmUpdaterUpdate
 
     Private Sub DoUpdate()
         Try
-            ' 1. Descargar
+            ' 1. Descargar (quitando lo que dejó un intento anterior)
+            If Directory.Exists(tempDir) Then Directory.Delete(tempDir, True)
             If Not Directory.Exists(tempDir) Then
                 Directory.CreateDirectory(tempDir)
             End If

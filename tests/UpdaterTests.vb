@@ -24,7 +24,7 @@ Public Class UpdaterTests
         Arrancar(Nothing, "updater", Servidor & "updater/AutoUpdater.zip", "7")
         Assert.Equal({"[Game]", "Version=0", "", "[Updater]", "Version=7", "", "[Settings]", "Language=ES"}, Ini())
 
-        Directory.Delete(Ruta("UpdateTemp"), True)
+        ' El intento anterior dejó sus archivos en UpdateTemp
         File.WriteAllLines(Ruta("version.ini"), {"[Game]", "Version=3"})
         Arrancar(Nothing, "updater", Servidor & "updater/AutoUpdater.zip", "8")
         Assert.Equal({"[Game]", "Version=3", "", "[Updater]", "Version=8"}, Ini())
