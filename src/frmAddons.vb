@@ -651,6 +651,9 @@ Public Class frmAddons
             Next
 
             UpdateProgress(100)
+            If Not installationStarted Then
+                Throw New Exception("No se pudo descargar ni extraer ningún ZIP del complemento")
+            End If
 
             ' Guardar lista de archivos instalados
             If installedFiles2.Count > 0 Then
@@ -670,10 +673,12 @@ Public Class frmAddons
         Catch ex As Exception
             pnlProgress.Visible = False
             Log("Error installing addon " & addon.Name & ": " & ex.Message)
-            ' Si no se instaló nada aún, usar modo de simulación
-            If Not installationStarted Then
+            ' Si no se instaló nada aún, usar modo de simulación solo en modo de prueba
+            If Not installationStarted AndAlso lblTestMode.Visible Then
                 Log("Archivos del servidor no disponibles o error temprano, usando modo de simulación para: " & addon.Name)
                 SimulateAddonInstallation(addon)
+            ElseIf Not installationStarted Then
+                ShowError("No se pudo instalar el complemento '" & addon.Name & "': " & ex.Message)
             Else
                 ' Si ya se instalaron archivos parcialmente, mostrar el error
                 ShowError("Hubo errores durante la instalación, pero se instalaron archivos parcialmente. Revisa el log de addons.")

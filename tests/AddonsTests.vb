@@ -13,7 +13,7 @@ Public Class AddonsTests
         Dim frm As frmAddons = Abrir()
 
         ' La línea # y la de menos de tres campos no cuentan
-        Assert.Equal({"Interfaz HD", "Pack de Sonidos"}, Nombres(frm))
+        Assert.Equal({"Interfaz HD", "Pack de Sonidos", "Mapas"}, Nombres(frm))
         Assert.Equal("Instalar", Boton(frm, "Interfaz HD").Text)
         Assert.Equal("Desinstalar", Boton(frm, "Pack de Sonidos").Text)
         Assert.NotNull(Boton(frm, "Interfaz HD").Parent.Controls.OfType(Of PictureBox)().First().Image)
@@ -111,10 +111,10 @@ Public Class AddonsTests
     End Sub
 
     <Fact>
-    Public Sub SinCarpetasEnElServidorSeSimulaSinTocarOtrosAddons()
+    Public Sub EnModoDePruebaSeSimulaSinTocarOtrosAddons()
         Dim otros As String() = {"[Addons]", "[hd_ui]", "system\l2.ini"}
         File.WriteAllLines(Ruta("version.ini"), otros)
-        Dim frm As frmAddons = Abrir()
+        Dim frm As frmAddons = Abrir("http://127.0.0.1:1/ES/")
         Dim sonidos As Button = Boton(frm, "Pack de Sonidos")
 
         sonidos.PerformClick()
@@ -125,6 +125,21 @@ Public Class AddonsTests
         Assert.Equal(otros, Ini())
         Assert.Equal(2, Mensajes.Count)
         Assert.StartsWith("Instalación Exitosa", Mensajes(0))
+    End Sub
+
+    <Fact>
+    Public Sub SinCarpetasOSinZipsValidosEnElServidorNoSeInstala()
+        Dim frm As frmAddons = Abrir()
+
+        ' Pack de Sonidos no tiene carpetas en el servidor; el ZIP de Mapas está dañado
+        For Each nombre As String In {"Pack de Sonidos", "Mapas"}
+            Boton(frm, nombre).PerformClick()
+            Assert.Equal("Instalar", Boton(frm, nombre).Text)
+        Next
+
+        Assert.False(File.Exists(Ruta("version.ini")))
+        Assert.Equal(2, Mensajes.Count)
+        Assert.All(Mensajes, Sub(m) Assert.StartsWith("Error: No se pudo instalar el complemento", m))
     End Sub
 
     Private Shared Sub Evento(ByVal c As Control, ByVal metodo As String, ByVal e As EventArgs)
