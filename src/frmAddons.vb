@@ -757,7 +757,7 @@ Public Class frmAddons
                     Using wc As New WebClient()
                         wc.Headers.Add("User-Agent", "SolsaNor-Launcher/2.1 (Windows NT; .NET Framework)")
                         Using sr As New StreamReader(wc.OpenRead(filelistUrl))
-                            While sr.Peek <> -1
+                            While Not sr.EndOfStream
                                 Dim line As String = sr.ReadLine()
                                 If line IsNot Nothing Then
                                     line = line.Trim()
