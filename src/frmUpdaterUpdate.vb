@@ -54,6 +54,13 @@ Public Class frmUpdaterUpdate
                 Case "Preparing" : Return "Preparando instalación..."
                 Case "Finishing" : Return "Finalizando..."
                 Case "PreparingStatus" : Return "Preparando..."
+                Case "Downloaded" : Return "Descarga completada"
+                Case "ExeFound" : Return "Ejecutable encontrado"
+                Case "Source" : Return "Origen"
+                Case "Target" : Return "Destino"
+                Case "BatchCreated" : Return "Script batch creado"
+                Case "Starting" : Return "Iniciando instalación..."
+                Case "Started" : Return "Instalación iniciada. El programa se cerrará automáticamente..."
                 Case Else : Return key
             End Select
         Else
@@ -64,6 +71,13 @@ Public Class frmUpdaterUpdate
                 Case "Preparing" : Return "Preparing installation..."
                 Case "Finishing" : Return "Finishing..."
                 Case "PreparingStatus" : Return "Preparing..."
+                Case "Downloaded" : Return "Download completed"
+                Case "ExeFound" : Return "Executable found"
+                Case "Source" : Return "Source"
+                Case "Target" : Return "Target"
+                Case "BatchCreated" : Return "Batch script created"
+                Case "Starting" : Return "Starting installation..."
+                Case "Started" : Return "Installation started. The program will close automatically..."
                 Case Else : Return key
             End Select
         End If
@@ -182,7 +196,7 @@ Public Class frmUpdaterUpdate
                 End If
             End Using
 
-            UpdateStatus("Descarga completada", 50)
+            UpdateStatus(T("Downloaded"), 50)
 
             ' Verificar que el archivo existe y tiene tamaño
             Dim zipInfo As New FileInfo(tempZip)
@@ -200,7 +214,7 @@ Public Class frmUpdaterUpdate
             Dim exeFiles() As String = Directory.GetFiles(tempDir, "*.exe", SearchOption.TopDirectoryOnly)
             If exeFiles.Length > 0 Then
                 extractedExe = exeFiles(0)
-                UpdateStatus($"Ejecutable encontrado: {Path.GetFileName(extractedExe)}", 55)
+                UpdateStatus($"{T("ExeFound")}: {Path.GetFileName(extractedExe)}", 55)
             Else
                 Throw New Exception("No se encontró ningún ejecutable en el ZIP")
             End If
@@ -213,7 +227,7 @@ Public Class frmUpdaterUpdate
             Dim updaterTargetPath As String = Path.Combine(myStartupPath, extractedFileName)
             Dim currentUpdaterPath As String = Path.Combine(myStartupPath, myFileName)
 
-            UpdateStatus($"Origen: {Path.GetFileName(sourceExe)} -> Destino: {extractedFileName}", 80)
+            UpdateStatus($"{T("Source")}: {Path.GetFileName(sourceExe)} -> {T("Target")}: {extractedFileName}", 80)
 
             Dim script As String = "@echo off" & vbCrLf &
                 "title Actualizando Actualizador" & vbCrLf &
@@ -269,7 +283,7 @@ Public Class frmUpdaterUpdate
 
             File.WriteAllText(batchFile, script)
 
-            UpdateStatus("Script batch creado", 85)
+            UpdateStatus(T("BatchCreated"), 85)
 
             ' 4. Actualizar version.ini
             Dim versionIniPath As String = Path.Combine(myStartupPath, "version.ini")
@@ -324,7 +338,7 @@ Public Class frmUpdaterUpdate
             Threading.Thread.Sleep(1000)
 
             ' Esperar un poco más para asegurar que todo esté listo
-            UpdateStatus("Preparando instalación...", 98)
+            UpdateStatus(T("Preparing"), 98)
             Threading.Thread.Sleep(500)
 
             ' Ejecutar el batch y cerrar el programa
@@ -336,14 +350,14 @@ Public Class frmUpdaterUpdate
                 .WorkingDirectory = myStartupPath
             }
 
-            UpdateStatus("Iniciando instalación...", 100)
+            UpdateStatus(T("Starting"), 100)
             Threading.Thread.Sleep(1000)
 
             ' Ejecutar el batch
             Dim batchProcess As Process = Process.Start(psi)
             Threading.Thread.Sleep(1000)
 
-            UpdateStatus("Instalación iniciada. El programa se cerrará automáticamente...", 100)
+            UpdateStatus(T("Started"), 100)
             Threading.Thread.Sleep(3000)
 
             ' Cerrar el formulario antes de salir
