@@ -591,7 +591,13 @@ Public Class frmAddons
                                                                        Dim percent As Integer = CInt(((downloadedZips - 1) * 100 / totalZips) + (e.ProgressPercentage / totalZips))
                                                                        UpdateProgress(percent)
                                                                    End Sub
-                            wc.DownloadFile(zipUrl, tempZip)
+                            ' Descarga asíncrona para que avance la barra de progreso
+                            Dim descarga As Task = wc.DownloadFileTaskAsync(zipUrl, tempZip)
+                            While Not descarga.IsCompleted
+                                Application.DoEvents()
+                                Thread.Sleep(10)
+                            End While
+                            descarga.GetAwaiter().GetResult()
                         End Using
 
                         Dim fileInfo As New FileInfo(tempZip)
