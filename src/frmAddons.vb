@@ -899,7 +899,15 @@ Public Class frmAddons
                                     Directory.CreateDirectory(directorioDestino)
                                 End If
 
-                                ZipFile.ExtractToDirectory(tempZip, Application.StartupPath)
+                                ' Extraer sobrescribiendo lo que ya exista en la carpeta del juego
+                                Using zipOriginal As ZipArchive = ZipFile.OpenRead(tempZip)
+                                    For Each entrada As ZipArchiveEntry In zipOriginal.Entries
+                                        Dim destino As String = Path.Combine(Application.StartupPath, entrada.FullName)
+                                        If String.IsNullOrEmpty(entrada.Name) OrElse Not IsPathInsideFolder(Application.StartupPath, destino) Then Continue For
+                                        Directory.CreateDirectory(Path.GetDirectoryName(destino))
+                                        entrada.ExtractToFile(destino, True)
+                                    Next
+                                End Using
 
                                 Try
                                     File.Delete(tempZip)
