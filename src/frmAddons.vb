@@ -1155,6 +1155,10 @@ Public Class frmAddons
         Try
             Dim iniPath As String = Path.Combine(Application.StartupPath, "version.ini")
             Dim addonsSection As New Dictionary(Of String, List(Of String))
+            ' Dentro de [Addons], solo estas secciones la cierran; las demás son de addons
+            Dim systemSections As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase) From {
+                "Game", "Updater", "Settings"
+            }
 
             ' Leer versión existente y extraer sección [Addons] si existe
             If File.Exists(iniPath) Then
@@ -1165,7 +1169,7 @@ Public Class frmAddons
                     Dim trimmedLine = line.Trim()
                     If trimmedLine.StartsWith("[Addons]") Then
                         inAddonsSection = True
-                    ElseIf trimmedLine.StartsWith("[") Then
+                    ElseIf trimmedLine.StartsWith("[") AndAlso (Not inAddonsSection OrElse systemSections.Contains(trimmedLine.Trim("["c, "]"c))) Then
                         inAddonsSection = False
                         currentAddon = ""
                     ElseIf inAddonsSection Then
@@ -1222,7 +1226,7 @@ Public Class frmAddons
                     Dim trimmedLine = line.Trim()
                     If trimmedLine.StartsWith("[Addons]") Then
                         inSection = True
-                    ElseIf inSection AndAlso trimmedLine.StartsWith("[") Then
+                    ElseIf inSection AndAlso trimmedLine.StartsWith("[") AndAlso systemSections.Contains(trimmedLine.Trim("["c, "]"c)) Then
                         inSection = False
                         If Not addonsSectionWritten Then
                             newLines.Add("[Addons]")
