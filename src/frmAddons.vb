@@ -473,7 +473,7 @@ Public Class frmAddons
             Log("Detectando carpetas automáticamente para: " & addon.Folder)
 
             Dim selectedFolders As New List(Of String)
-            Dim installedFiles2 As New List(Of String)
+            Dim installedFiles As New List(Of String)
 
             ' Detectar carpetas disponibles automáticamente
             ' Primero intentar listar el contenido de la carpeta de addons
@@ -633,7 +633,7 @@ Public Class frmAddons
                                 If Not Directory.Exists(destDir) Then Directory.CreateDirectory(destDir)
 
                                 entry.ExtractToFile(destPath, True)
-                                installedFiles2.Add(Path.Combine(installFolder, normalizedEntry))
+                                installedFiles.Add(Path.Combine(installFolder, normalizedEntry))
                             Next
                         End Using
 
@@ -662,8 +662,8 @@ Public Class frmAddons
             End If
 
             ' Guardar lista de archivos instalados
-            If installedFiles2.Count > 0 Then
-                SaveAddonFilesList(addon.Folder, installedFiles2)
+            If installedFiles.Count > 0 Then
+                SaveAddonFilesList(addon.Folder, installedFiles)
                 Log("Lista de archivos instalados guardada para: " & addon.Folder)
             End If
 
