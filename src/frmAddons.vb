@@ -1293,12 +1293,12 @@ Public Class frmAddons
                 End If
             End If
 
-            Dim lines2 As String() = File.ReadAllLines(iniPath)
-            Dim files2 As New List(Of String)
+            Dim iniLines As String() = File.ReadAllLines(iniPath)
+            Dim iniFiles As New List(Of String)
             Dim inAddonsSection As Boolean = False
             Dim inCurrentAddon As Boolean = False
 
-            For Each line As String In lines2
+            For Each line As String In iniLines
                 Dim trimmedLine As String = line.Trim()
 
                 If trimmedLine.StartsWith("[Addons]") Then
@@ -1313,12 +1313,12 @@ Public Class frmAddons
                     End If
                 ElseIf inAddonsSection AndAlso inCurrentAddon Then
                     If Not String.IsNullOrWhiteSpace(trimmedLine) Then
-                        files2.Add(trimmedLine)
+                        iniFiles.Add(trimmedLine)
                     End If
                 End If
             Next
 
-            Return files2.ToArray()
+            Return iniFiles.ToArray()
 
         Catch ex As Exception
             Log("Error leyendo lista de archivos desde version.ini: " & ex.Message)
