@@ -354,7 +354,7 @@ Public Class frmUpdaterUpdate
             Threading.Thread.Sleep(1000)
 
             ' Ejecutar el batch
-            Dim batchProcess As Process = Process.Start(psi)
+            Process.Start(psi)
             Threading.Thread.Sleep(1000)
 
             UpdateStatus(T("Started"), 100)
