@@ -12,6 +12,10 @@ Public Class frmAddons
     Private addonsURL As String = ""
     Private addonsListURL As String = ""
     Private currentLang As String = "ES"
+    ' Dentro de [Addons], solo estas secciones la cierran; las demás son de addons
+    Private ReadOnly systemSections As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase) From {
+        "Game", "Updater", "Settings"
+    }
 
     Private pnlMain As Panel
     Private pnlHeader As Panel
@@ -1155,10 +1159,6 @@ Public Class frmAddons
         Try
             Dim iniPath As String = Path.Combine(Application.StartupPath, "version.ini")
             Dim addonsSection As New Dictionary(Of String, List(Of String))
-            ' Dentro de [Addons], solo estas secciones la cierran; las demás son de addons
-            Dim systemSections As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase) From {
-                "Game", "Updater", "Settings"
-            }
 
             ' Leer versión existente y extraer sección [Addons] si existe
             If File.Exists(iniPath) Then
@@ -1336,10 +1336,6 @@ Public Class frmAddons
             Dim inAddonsSection As Boolean = False
             Dim currentSection As String = ""
             Dim skipCurrentAddon As Boolean = False
-
-            Dim systemSections As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase) From {
-                "Game", "Updater", "Settings"
-            }
 
             For Each line As String In lines
                 Dim trimmedLine As String = line.Trim()
