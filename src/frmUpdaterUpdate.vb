@@ -168,9 +168,7 @@ Public Class frmUpdaterUpdate
         Try
             ' 1. Descargar (quitando lo que dejó un intento anterior)
             If Directory.Exists(tempDir) Then Directory.Delete(tempDir, True)
-            If Not Directory.Exists(tempDir) Then
-                Directory.CreateDirectory(tempDir)
-            End If
+            Directory.CreateDirectory(tempDir)
 
             UpdateStatus(T("Downloading"), 0)
 
